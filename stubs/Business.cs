@@ -5,9 +5,12 @@
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
+using System.Configuration;
 using System.Data;
+using System.Linq;
 using System.Runtime.Serialization;
 using System.Windows.Forms;
+using Npgsql;
 
 namespace MicroFour.StrataFrame.Security {
 	public class Permission { }
@@ -73,7 +76,7 @@ namespace MicroFour.StrataFrame.Business {
 		public ContainerControl ParentContainer { get; set; }
 		public ISynchronizeInvoke SynchronizingObject { get; set; }
 		public List<string> BrokenRules { get; } = new List<string>();
-		public bool Editing { get; }
+		public bool Editing { get; private set; }
 		public int Count => Table.Rows.Count;
 		public int CurrentRowIndex => _index;
 		public DataRow CurrentRow => Table.Rows[_index];
@@ -114,6 +117,96 @@ namespace MicroFour.StrataFrame.Business {
 		public void MoveAbsolute(int index) {
 			_index = Math.Max(0, Math.Min(index, Count - 1));
 			Changed?.Invoke(this, EventArgs.Empty);
+		}
+
+		/// <summary>Adds a row of non-null values, current and in edit, then raises SetDefaultValues.</summary>
+		public void Add() {
+			DataRow row = Table.NewRow();
+			foreach (DataColumn column in Table.Columns)
+				row[column] = column.DataType == typeof(string) ? "" : Activator.CreateInstance(column.DataType);
+			Table.Rows.Add(row);
+			Editing = true;
+			SetDefaultValues?.Invoke();
+			MoveAbsolute(Count - 1);
+		}
+
+		public void Edit() {
+			Editing = true;
+			MoveAbsolute(_index);
+		}
+
+		public void Undo() {
+			Table.RejectChanges();
+			Editing = false;
+			MoveAbsolute(_index);
+		}
+
+		/// <summary>Removes the current row from the database at once.</summary>
+		public void DeleteCurrentRow() {
+			DataRow row = CurrentRow;
+			if (row.RowState != DataRowState.Added)
+				using (NpgsqlConnection connection = Connect())
+					Command(connection, $"DELETE FROM {QuotedTable} WHERE {Assignments(PrimaryKeyFields, 0, " AND ")}",
+						PrimaryKeyFields.Select(f => row[f])).ExecuteNonQuery();
+			Table.Rows.Remove(row);
+			MoveAbsolute(_index);
+		}
+
+		/// <summary>
+		/// Checks the rules of every added or changed row, then writes them; BusinessId comes back
+		/// from the database. Returns false when a rule is broken.
+		/// </summary>
+		public bool Save() {
+			List<DataRow> rows = Table.Rows.Cast<DataRow>()
+				.Where(r => r.RowState == DataRowState.Added || r.RowState == DataRowState.Modified).ToList();
+			int current = _index;
+			BrokenRules.Clear();
+			foreach (DataRow row in rows) {
+				_index = Table.Rows.IndexOf(row);
+				foreach (string field in RequiredFields)
+					if (string.IsNullOrEmpty(Convert.ToString(row[field])))
+						AddBrokenRule(field, field + " is required.");
+				CheckRulesOnCurrentRow?.Invoke(new CheckRulesEventArgs());
+			}
+			_index = current;
+			if (BrokenRules.Count > 0) return false;
+
+			using (NpgsqlConnection connection = Connect())
+				foreach (DataRow row in rows) {
+					Write(connection, row);
+					row.AcceptChanges();
+				}
+			Editing = false;
+			MoveAbsolute(_index);
+			return true;
+		}
+
+		private void Write(NpgsqlConnection connection, DataRow row) {
+			string[] fields = AllFieldsList.Except(PrimaryKeyFields).ToArray();
+			if (row.RowState == DataRowState.Added)
+				row[PrimaryKeyFields[0]] = Command(connection, $"INSERT INTO {QuotedTable} ({string.Join(", ", fields.Select(f => $"\"{f}\""))}) VALUES ({string.Join(", ", fields.Select((f, i) => "@p" + i))}) RETURNING \"{PrimaryKeyFields[0]}\"",
+					fields.Select(f => row[f])).ExecuteScalar();
+			else
+				Command(connection, $"UPDATE {QuotedTable} SET {Assignments(fields, 0, ", ")} WHERE {Assignments(PrimaryKeyFields, fields.Length, " AND ")}",
+					fields.Concat(PrimaryKeyFields).Select(f => row[f])).ExecuteNonQuery();
+		}
+
+		private string QuotedTable => $"\"{TableSchema}\".\"{TableName}\"";
+
+		private static string Assignments(IEnumerable<string> fields, int first, string separator) =>
+			string.Join(separator, fields.Select((f, i) => $"\"{f}\" = @p{first + i}"));
+
+		private NpgsqlConnection Connect() {
+			var connection = new NpgsqlConnection(ConfigurationManager.ConnectionStrings[Database].ConnectionString);
+			connection.Open();
+			return connection;
+		}
+
+		private static NpgsqlCommand Command(NpgsqlConnection connection, string sql, IEnumerable<object> values) {
+			var command = new NpgsqlCommand(sql, connection);
+			int i = 0;
+			foreach (object value in values) command.Parameters.AddWithValue("p" + i++, value);
+			return command;
 		}
 	}
 }

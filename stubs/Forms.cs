@@ -42,6 +42,8 @@ namespace MicroFour.StrataFrame.Messaging {
 }
 
 namespace MicroFour.StrataFrame.UI.Windows.Forms {
+	using MicroFour.StrataFrame.Messaging;
+
 	[AttributeUsage(AttributeTargets.Property)]
 	public class BusinessFieldDisplayInEditorAttribute : Attribute { }
 
@@ -50,6 +52,22 @@ namespace MicroFour.StrataFrame.UI.Windows.Forms {
 		public BusinessLayer PrimaryBusinessObject { get; set; }
 		public Control FocusControlOnAdd { get; set; }
 		public Control FocusControlOnEdit { get; set; }
+
+		public void Add() {
+			PrimaryBusinessObject.Add();
+			FocusControlOnAdd?.Focus();
+		}
+
+		public void Edit() {
+			PrimaryBusinessObject.Edit();
+			FocusControlOnEdit?.Focus();
+		}
+
+		/// <summary>Saves; shows the broken rules.</summary>
+		public void Save() {
+			if (!PrimaryBusinessObject.Save())
+				MessageForm.ShowMessage(string.Join(Environment.NewLine, PrimaryBusinessObject.BrokenRules));
+		}
 	}
 }
 
@@ -101,6 +119,12 @@ namespace MicroFour.StrataFrame.UI.Windows.Forms.DevEx {
 			ReadOnly = !_businessObject.Editing;
 			Text = FieldText;
 		}
+
+		protected override void OnTextChanged(EventArgs e) {
+			base.OnTextChanged(e);
+			if (_businessObject?.Editing == true && _businessObject.Count > 0 && Text != FieldText)
+				Field.SetValue(_businessObject, Text);
+		}
 	}
 
 	/// <summary>Docks the maintenance toolbar in the first dock control and runs its buttons on the form.</summary>
@@ -122,11 +146,39 @@ namespace MicroFour.StrataFrame.UI.Windows.Forms.DevEx {
 		public void BeginInit() { }
 
 		public void EndInit() {
-			foreach (string name in Buttons)
-				_toolbar.Items.Add(new ToolStripButton(name) { Name = name });
+			foreach (string name in Buttons) {
+				var button = new ToolStripButton(name) { Name = name };
+				button.Click += (sender, e) => Run(name);
+				_toolbar.Items.Add(button);
+			}
 			DockControls[0].Dock = DockStyle.Top;
 			DockControls[0].Height = _toolbar.PreferredSize.Height;
 			DockControls[0].Controls.Add(_toolbar);
+			Form.PrimaryBusinessObject.Changed += (sender, e) => EnableButtons();
+			EnableButtons();
+		}
+
+		private void Run(string button) {
+			BusinessLayer businessObject = Form.PrimaryBusinessObject;
+			switch (button) {
+				case "New": Form.Add(); break;
+				case "Edit": Form.Edit(); break;
+				case "Save": Form.Save(); break;
+				case "Undo": businessObject.Undo(); break;
+				case "Delete": businessObject.DeleteCurrentRow(); break;
+				case "First": businessObject.MoveAbsolute(0); break;
+				case "Previous": businessObject.MoveAbsolute(businessObject.CurrentRowIndex - 1); break;
+				case "Next": businessObject.MoveAbsolute(businessObject.CurrentRowIndex + 1); break;
+				case "Last": businessObject.MoveAbsolute(businessObject.Count - 1); break;
+			}
+		}
+
+		/// <summary>Save and Undo only while editing; the others only while not, and those that act on a row only with one.</summary>
+		private void EnableButtons() {
+			BusinessLayer businessObject = Form.PrimaryBusinessObject;
+			foreach (ToolStripItem item in _toolbar.Items)
+				item.Enabled = item.Name == "Save" || item.Name == "Undo" ? businessObject.Editing
+					: !businessObject.Editing && (item.Name == "New" || item.Name == "Browse" || businessObject.Count > 0);
 		}
 	}
 }

@@ -20,8 +20,20 @@ Public Class BusinessMaintenanceTests
         Query("DELETE FROM dbo.""Business"" WHERE ""Name"" LIKE @p", "xunit%")
     End Sub
 
+    Private ReadOnly Property Toolbar As ToolStrip
+        Get
+            Return CType(form.barDockControlTop.Controls(0), ToolStrip)
+        End Get
+    End Property
+
     Private Sub Press(button As String)
-        CType(form.barDockControlTop.Controls(0), ToolStrip).Items(button).PerformClick()
+        Toolbar.Items(button).PerformClick()
+    End Sub
+
+    Private Sub FocusElsewhere()
+        Dim other As New TextBox
+        form.PanelControl1.Controls.Add(other)
+        other.Focus()
     End Sub
 
     Private Sub AddBusiness(name As String)
@@ -67,10 +79,88 @@ Public Class BusinessMaintenanceTests
     Public Sub StartShowsHeaderToolbarAndNameFieldBoundToBusinessBO()
         Assert.Equal("Business Maintenance", form.GradientFormHeader1.Title)
         Assert.Equal("Maintain the business record below.", form.GradientFormHeader1.DetailText)
-        Assert.Equal(10, CType(form.barDockControlTop.Controls(0), ToolStrip).Items.Count)
+        Assert.Equal(10, Toolbar.Items.Count)
         Assert.Same(form.gbxDetails, form.txtName.Parent)
         Assert.Same(form.BusinessBO, form.txtName.BusinessObject)
         Assert.True(form.txtName.ReadOnly)
+    End Sub
+
+    <Fact>
+    Public Sub NewTypeAndSaveInsertsTheRowWithItsIdFromTheDatabase()
+        Dim defaultsSet As Boolean
+        AddHandler form.BusinessBO.SetDefaultValues, Sub() defaultsSet = True
+        FocusElsewhere()
+        Press("New")
+        Assert.True(defaultsSet)
+        Assert.Same(form.txtName, form.ActiveControl)
+        Assert.Equal("", form.BusinessBO.Name)
+        Assert.True(Toolbar.Items("Save").Enabled And Not Toolbar.Items("New").Enabled)
+        form.txtName.Text = "xunit added"
+        Press("Save")
+        Assert.NotEqual(0, form.BusinessBO.BusinessId)
+        Assert.Equal("xunit added", StoredName())
+        Assert.True(form.txtName.ReadOnly)
+    End Sub
+
+    <Fact>
+    Public Sub EditChangeAndSaveUpdatesTheRow()
+        AddBusiness("xunit before")
+        FocusElsewhere()
+        Press("Edit")
+        Assert.Same(form.txtName, form.ActiveControl)
+        form.txtName.Text = "xunit after"
+        Press("Save")
+        Assert.Equal("xunit after", StoredName())
+    End Sub
+
+    <Fact>
+    Public Sub UndoDropsPendingEditsAndNewRecords()
+        AddBusiness("xunit stored")
+        Press("Edit")
+        form.txtName.Text = "xunit typed"
+        Press("Undo")
+        Assert.Equal("xunit stored", form.txtName.Text)
+        Assert.Equal("xunit stored", form.BusinessBO.Name)
+        Press("New")
+        Press("Undo")
+        Assert.Equal(1, form.BusinessBO.Count)
+        Assert.Equal("xunit stored", form.txtName.Text)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesTheCurrentRecordFromTheDatabase()
+        AddBusiness("xunit deleted")
+        Dim id As Integer = form.BusinessBO.BusinessId
+        Press("Delete")
+        Assert.Null(Query("SELECT ""Name"" FROM dbo.""Business"" WHERE ""BusinessId"" = @p", id))
+        Assert.Equal(0, form.BusinessBO.Count)
+    End Sub
+
+    <Fact>
+    Public Sub NavigationMovesOverTheRecordsBusinessBOHolds()
+        AddBusiness("xunit 1")
+        AddBusiness("xunit 2")
+        AddBusiness("xunit 3")
+        Press("First")
+        Assert.Equal("xunit 1", form.txtName.Text)
+        Press("Next")
+        Assert.Equal("xunit 2", form.BusinessBO.Name)
+        Press("Last")
+        Assert.Equal("xunit 3", form.txtName.Text)
+        Press("Previous")
+        Assert.Equal("xunit 2", form.txtName.Text)
+    End Sub
+
+    <Fact>
+    Public Sub RequiredFieldBrokenStopsTheSaveAndIsShown()
+        form.BusinessBO.RequiredFields.Add("Name")
+        Press("New")
+        Assert.Equal({"Name is required."}, Messages(Sub() Press("Save")))
+        Assert.True(form.BusinessBO.Editing)
+        Assert.Equal(0L, Query("SELECT count(*) FROM dbo.""Business"" WHERE ""BusinessId"" = @p", form.BusinessBO.BusinessId))
+        form.txtName.Text = "xunit required"
+        Assert.Empty(Messages(Sub() Press("Save")))
+        Assert.Equal("xunit required", StoredName())
     End Sub
 
 End Class
