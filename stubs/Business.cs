@@ -191,6 +191,21 @@ namespace MicroFour.StrataFrame.Business {
 					fields.Concat(PrimaryKeyFields).Select(f => row[f])).ExecuteNonQuery();
 		}
 
+		/// <summary>Loads the rows that match a WHERE clause with parameters @p0, @p1, ...</summary>
+		internal void Fill(string where, IEnumerable<object> values) {
+			using (NpgsqlConnection connection = Connect()) {
+				Table.Clear();
+				new NpgsqlDataAdapter(Command(connection, $"SELECT {AllFieldNames.Replace('[', '"').Replace(']', '"')} FROM {QuotedTable} {where}", values)).Fill(Table);
+			}
+		}
+
+		/// <summary>Takes the given rows as its own, current on one of them.</summary>
+		internal void Load(IEnumerable<DataRow> rows, int current) {
+			Table.Clear();
+			foreach (DataRow row in rows) Table.ImportRow(row);
+			MoveAbsolute(current);
+		}
+
 		private string QuotedTable => $"\"{TableSchema}\".\"{TableName}\"";
 
 		private static string Assignments(IEnumerable<string> fields, int first, string separator) =>

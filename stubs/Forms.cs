@@ -166,6 +166,7 @@ namespace MicroFour.StrataFrame.UI.Windows.Forms.DevEx {
 				case "Save": Form.Save(); break;
 				case "Undo": businessObject.Undo(); break;
 				case "Delete": businessObject.DeleteCurrentRow(); break;
+				case "Browse": BrowseDialog.ShowDialog(); break;
 				case "First": businessObject.MoveAbsolute(0); break;
 				case "Previous": businessObject.MoveAbsolute(businessObject.CurrentRowIndex - 1); break;
 				case "Next": businessObject.MoveAbsolute(businessObject.CurrentRowIndex + 1); break;

@@ -163,4 +163,27 @@ Public Class BusinessMaintenanceTests
         Assert.Equal("xunit required", StoredName())
     End Sub
 
+    <Fact>
+    Public Sub BrowseFindsNamesByStyleSortedAndLoadsTheChosenOne()
+        AddBusiness("xunit Bravo")
+        AddBusiness("xunit Beta")
+        AddBusiness("xunit Alpha")
+        Dim listed As String() = Nothing
+        Messages(Sub() Press("Browse"),
+                 Sub(dialog)
+                     Dim find = Function(name As String) dialog.Controls.Find(name, True)(0)
+                     CType(find("NameStyle"), ComboBox).SelectedItem = MicroFour.StrataFrame.UI.BrowseDialogAllSearchTypes.EndsWith
+                     find("Name").Text = "a"
+                     CType(find("Search"), Button).PerformClick()
+                     Dim results = CType(find("Results"), ListView)
+                     listed = results.Items.Cast(Of ListViewItem).Select(Function(item) item.Text).ToArray()
+                     results.Items(1).Selected = True
+                     CType(find("OK"), Button).PerformClick()
+                 End Sub)
+        Assert.Equal({"xunit Alpha", "xunit Beta"}, listed)
+        Assert.Equal(2, form.BusinessBO.Count)
+        Assert.Equal("xunit Beta", form.BusinessBO.Name)
+        Assert.Equal("xunit Beta", form.txtName.Text)
+    End Sub
+
 End Class
