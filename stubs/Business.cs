@@ -154,7 +154,8 @@ namespace MicroFour.StrataFrame.Business {
 
 		/// <summary>
 		/// Checks the rules of every added or changed row, then writes them; BusinessId comes back
-		/// from the database. Returns false when a rule is broken.
+		/// from the database. Returns false when a rule is broken or the database refuses a row, after
+		/// raising ErrorSaving; AcceptRowChangesMode AfterAllRowsSaved saves all rows or none.
 		/// </summary>
 		public bool Save() {
 			List<DataRow> rows = Table.Rows.Cast<DataRow>()
@@ -171,14 +172,35 @@ namespace MicroFour.StrataFrame.Business {
 			_index = current;
 			if (BrokenRules.Count > 0) return false;
 
-			using (NpgsqlConnection connection = Connect())
-				foreach (DataRow row in rows) {
-					Write(connection, row);
-					row.AcceptChanges();
+			bool failed = false;
+			try {
+				using (NpgsqlConnection connection = Connect())
+				using (NpgsqlTransaction transaction = AcceptRowChangesMode == AcceptRowChangesOptions.AfterAllRowsSaved ? connection.BeginTransaction() : null) {
+					foreach (DataRow row in rows) {
+						try {
+							transaction?.Save("row");
+							Write(connection, row);
+							if (transaction == null) row.AcceptChanges();
+						} catch (NpgsqlException ex) {
+							failed = true;
+							transaction?.Rollback("row");
+							ErrorSaving?.Invoke(new ErrorSavingEventArgs(ex));
+							if (ErrorSavingMode == ErrorSavingOptions.StopSaving) break;
+						}
+					}
+					if (failed) transaction?.Rollback();
+					else if (transaction != null) {
+						transaction.Commit();
+						rows.ForEach(r => r.AcceptChanges());
+					}
 				}
-			Editing = false;
+			} catch (Exception ex) when (!failed && (ex is NpgsqlException || ex is System.Net.Sockets.SocketException)) {
+				failed = true;
+				ErrorSaving?.Invoke(new ErrorSavingEventArgs(ex));
+			}
+			Editing = failed;
 			MoveAbsolute(_index);
-			return true;
+			return !failed;
 		}
 
 		private void Write(NpgsqlConnection connection, DataRow row) {

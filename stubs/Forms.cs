@@ -63,10 +63,13 @@ namespace MicroFour.StrataFrame.UI.Windows.Forms {
 			FocusControlOnEdit?.Focus();
 		}
 
-		/// <summary>Saves; shows the broken rules.</summary>
+		/// <summary>Saves; shows the broken rules, or raises ErrorSaving when the database refused a row.</summary>
 		public void Save() {
-			if (!PrimaryBusinessObject.Save())
+			if (PrimaryBusinessObject.Save()) return;
+			if (PrimaryBusinessObject.BrokenRules.Count > 0)
 				MessageForm.ShowMessage(string.Join(Environment.NewLine, PrimaryBusinessObject.BrokenRules));
+			else
+				ErrorSaving?.Invoke(new ErrorSavingByFormEventArgs());
 		}
 	}
 }

@@ -186,4 +186,29 @@ Public Class BusinessMaintenanceTests
         Assert.Equal("xunit Beta", form.txtName.Text)
     End Sub
 
+    <Fact>
+    Public Sub RefusedSaveRaisesBusinessBOThenFormErrorSavingAndSavesNoRow()
+        Press("New")
+        form.txtName.Text = "xunit held back"
+        form.BusinessBO.Add()
+        Dim tooLong As New String("x"c, 201)
+        form.txtName.Text = tooLong
+        Assert.Equal({"Business object ErrorSaving event triggered.", "Form ErrorSaving event triggered."}, Messages(Sub() Press("Save")))
+        Assert.Equal(0L, Query("SELECT count(*) FROM dbo.""Business"" WHERE ""Name"" LIKE @p", "xunit%"))
+        Assert.True(form.BusinessBO.Editing)
+        Assert.Equal(tooLong, form.txtName.Text)
+    End Sub
+
+    <Fact>
+    Public Sub BusinessBOSerializesWithItsRows()
+        Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+        Using stream As New IO.MemoryStream()
+            form.BusinessBO.Add()
+            form.BusinessBO.Name = "xunit serialized"
+            formatter.Serialize(stream, form.BusinessBO)
+            stream.Position = 0
+            Assert.Equal("xunit serialized", CType(formatter.Deserialize(stream), Test2BO_VB.BusinessBO).Name)
+        End Using
+    End Sub
+
 End Class
