@@ -126,8 +126,9 @@ namespace MicroFour.StrataFrame.Business {
 				row[column] = column.DataType == typeof(string) ? "" : Activator.CreateInstance(column.DataType);
 			Table.Rows.Add(row);
 			Editing = true;
+			_index = Count - 1;
 			SetDefaultValues?.Invoke();
-			MoveAbsolute(Count - 1);
+			MoveAbsolute(_index);
 		}
 
 		public void Edit() {
