@@ -25,10 +25,7 @@ namespace MicroFour.StrataFrame.Business {
 	public class RequiredFieldsCollection : List<string> { }
 	public class CheckRulesEventArgs : EventArgs { }
 	public class ErrorSavingByFormEventArgs : EventArgs { }
-	public class ErrorSavingEventArgs : EventArgs {
-		public ErrorSavingEventArgs(Exception exception) { Exception = exception; }
-		public Exception Exception { get; }
-	}
+	public class ErrorSavingEventArgs : EventArgs { }
 	public class CheckFieldSecurityEventArgsBase : EventArgs { }
 	public class CheckFieldSecurityEventArgs<T> : CheckFieldSecurityEventArgsBase {
 		public CheckFieldSecurityEventArgs(Enum field, string customField, Permission permission) { }
@@ -182,10 +179,10 @@ namespace MicroFour.StrataFrame.Business {
 							transaction?.Save("row");
 							Write(connection, row);
 							if (transaction == null) row.AcceptChanges();
-						} catch (NpgsqlException ex) {
+						} catch (NpgsqlException) {
 							failed = true;
 							transaction?.Rollback("row");
-							ErrorSaving?.Invoke(new ErrorSavingEventArgs(ex));
+							ErrorSaving?.Invoke(new ErrorSavingEventArgs());
 							if (ErrorSavingMode == ErrorSavingOptions.StopSaving) break;
 						}
 					}
@@ -197,7 +194,7 @@ namespace MicroFour.StrataFrame.Business {
 				}
 			} catch (Exception ex) when (!failed && (ex is NpgsqlException || ex is System.Net.Sockets.SocketException)) {
 				failed = true;
-				ErrorSaving?.Invoke(new ErrorSavingEventArgs(ex));
+				ErrorSaving?.Invoke(new ErrorSavingEventArgs());
 			}
 			Editing = failed;
 			MoveAbsolute(_index);
