@@ -269,14 +269,14 @@ namespace Test2BO_VB {
 
 		#region Handlers
 		private void AddHandlers() {
-			CheckRulesOnCurrentRow += BusinessesBO_CheckRulesOnCurrentRow;
-			SetDefaultValues += BusinessesBO_SetDefaultValues;
+			CheckRulesOnCurrentRow += BusinessBO_CheckRulesOnCurrentRow;
+			SetDefaultValues += BusinessBO_SetDefaultValues;
 		}
 
-		private void BusinessesBO_CheckRulesOnCurrentRow(CheckRulesEventArgs e) {
+		private void BusinessBO_CheckRulesOnCurrentRow(CheckRulesEventArgs e) {
 		}
 
-		private void BusinessesBO_SetDefaultValues() {
+		private void BusinessBO_SetDefaultValues() {
 		}
 		#endregion
 
