@@ -1,5 +1,4 @@
 using System;
-using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Data;
@@ -14,7 +13,6 @@ namespace Test2BO_VB {
 	public class BusinessBO : BusinessLayer {
 		#region Private Fields
 
-		private static ArrayList __ENCList = new ArrayList();
 		private System.ComponentModel.IContainer components;
 		private static string[] _PrimaryKeyFields = {"BusinessId"};
 		private CheckFieldSecurityEventHandler CheckFieldSecurityEvent;
@@ -73,21 +71,18 @@ namespace Test2BO_VB {
 
 		[System.Diagnostics.DebuggerNonUserCode()]
 		public BusinessBO() {
-			__ENCList.Add(new WeakReference(this));
 			InitializeComponent();
 			AddHandlers();
 		}
 
 		[System.Diagnostics.DebuggerNonUserCode()]
 		public BusinessBO(System.ComponentModel.IContainer Container) {
-			__ENCList.Add(new WeakReference(this));
 			Container.Add(this);
 			InitializeComponent();
 			AddHandlers();
 		}
 
 		protected BusinessBO(System.Runtime.Serialization.SerializationInfo info, System.Runtime.Serialization.StreamingContext context) : base(info, context) {
-			__ENCList.Add(new WeakReference(this));
 			InitializeComponent();
 			AddHandlers();
 		}
