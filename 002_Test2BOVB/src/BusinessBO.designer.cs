@@ -152,8 +152,7 @@ namespace Test2BO_VB {
 			}
 		}
 		protected override System.Data.DataColumn[] CreateTableSchema() {
-			System.Data.DataColumn[] columns = { new System.Data.DataColumn("BusinessId", typeof(int)), new System.Data.DataColumn("Name", typeof(string)) };
-			return columns;
+			return new System.Data.DataColumn[] { new System.Data.DataColumn("BusinessId", typeof(int)), new System.Data.DataColumn("Name", typeof(string)) };
 		}
 		protected void AddBrokenRule(BusinessBOFieldNames Field, string ErrorMessage) {
 			base.AddBrokenRule(Field, ErrorMessage);
