@@ -61,8 +61,8 @@ namespace Test2BO_VB {
 			_FieldLengths.Add("Name", 200);
 
 			_FieldNativeDbTypes = new Dictionary<string, int>(2);
-			_FieldNativeDbTypes.Add("BusinessId", 8);
-			_FieldNativeDbTypes.Add("Name", 12);
+			_FieldNativeDbTypes.Add("BusinessId", (int)SqlDbType.Int);
+			_FieldNativeDbTypes.Add("Name", (int)SqlDbType.NVarChar);
 
 			_FieldPermissionKeys = new Dictionary<string, string>(2);
 			_FieldPermissionKeys.Add("BusinessId", string.Empty);
