@@ -39,7 +39,7 @@ namespace Test2BO_VB {
 
 		#region Constructors
 		static BusinessBO() {
-			_PropertyDescriptors = new PropertyDescriptorDictionary(7);
+			_PropertyDescriptors = new PropertyDescriptorDictionary(2);
 			_PropertyDescriptors.Add("BusinessId", new Field_BusinessId_Descriptor());
 			_PropertyDescriptors.Add("Name", new Field_Name_Descriptor());
 
